@@ -1,0 +1,1 @@
+-- Tables and sequences the program reads and writes (MariaDB stand-in, sql_mode=ORACLE).
