@@ -1,5 +1,8 @@
 Imports Oracle.DataAccess.Client
 
+' The importers and the main window share module-level state, so test classes run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The MariaDB stand-in that stubs/mariadb/start runs (database h0291mh on 127.0.0.1).
 ''' </summary>

@@ -493,6 +493,14 @@ Module ModH0291MH_Main
     End Function
 
     ''' <summary>
+    ''' Nothing and DBNull become "", anything else its text.
+    ''' </summary>
+    Public Function NulToNullString(ByVal value As Object) As String
+        If value Is Nothing OrElse IsDBNull(value) Then Return ""
+        Return value.ToString()
+    End Function
+
+    ''' <summary>
     ''' Finds the SUB code for a name under intMain. An empty name counts as valid and sets intSub
     ''' to 0. No match returns False and also sets intSub to 0.
     ''' </summary>

@@ -81,7 +81,7 @@ Public Class mFrmH0291MH
 
         ' mblnDBOpen records whether this form opened the connection. FormClosed closes it only in
         ' that case.
-        If mcnnMate.State = Data.ConnectionState.Closed Then
+        If mcnnMate.State = ConnectionState.Closed Then
             If Not gobjCommDB.pfcDBOpen() Then
                 MsgBox("データベースに接続できませんでした。強制終了いたします。")
                 End
@@ -2397,6 +2397,17 @@ Public Class mFrmH0291MH
     End Sub
 
 #Region "実行処理                                                                         "
+    ''' <summary>
+    ''' F12: a re-imported file's earlier rows are deleted first, then the product masters, the orders
+    ''' and the allocations are written, each in its own transaction. True only when all succeeded.
+    ''' </summary>
+    Private Function sub実行() As Boolean
+        If _IsRegisteredFile AndAlso Not DeleteRegesterdFile() Then Return False
+        If Not mH1280MTA.sub実行処理() Then Return False
+        If Not mH0921MT.Fnc実行処理() Then Return False
+        Return Fnc実行処理()
+    End Function
+
     ''' <summary>
     ''' Writes every row whose mintERR is below 9 in one transaction. Any exception rolls back all
     ''' rows and returns False.
