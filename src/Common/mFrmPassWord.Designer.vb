@@ -1,0 +1,93 @@
+Namespace cls共通
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class mFrmPassWord
+    Inherits System.Windows.Forms.Form
+
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Windows フォーム デザイナーで必要です。
+    Private components As System.ComponentModel.IContainer
+
+    'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
+    'Windows フォーム デザイナーを使用して変更できます。  
+    'コード エディターを使って変更しないでください。
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lblPassWord = New System.Windows.Forms.Label()
+        Me.txtPassWord = New System.Windows.Forms.TextBox()
+        Me.btnOK = New System.Windows.Forms.Button()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'lblPassWord
+        '
+        Me.lblPassWord.Font = New System.Drawing.Font("MS UI Gothic", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.lblPassWord.Location = New System.Drawing.Point(12, 20)
+        Me.lblPassWord.Name = "lblPassWord"
+        Me.lblPassWord.Size = New System.Drawing.Size(120, 26)
+        Me.lblPassWord.TabIndex = 0
+        Me.lblPassWord.Text = "パスワード:"
+        Me.lblPassWord.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'txtPassWord
+        '
+        Me.txtPassWord.Font = New System.Drawing.Font("MS UI Gothic", 14.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.txtPassWord.ImeMode = System.Windows.Forms.ImeMode.Disable
+        Me.txtPassWord.Location = New System.Drawing.Point(136, 20)
+        Me.txtPassWord.MaxLength = 9
+        Me.txtPassWord.Name = "txtPassWord"
+        Me.txtPassWord.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
+        Me.txtPassWord.Size = New System.Drawing.Size(140, 26)
+        Me.txtPassWord.TabIndex = 1
+        '
+        'btnOK
+        '
+        Me.btnOK.Location = New System.Drawing.Point(64, 64)
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Size = New System.Drawing.Size(100, 32)
+        Me.btnOK.TabIndex = 2
+        Me.btnOK.Text = "ＯＫ"
+        '
+        'btnCancel
+        '
+        Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btnCancel.Location = New System.Drawing.Point(176, 64)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(100, 32)
+        Me.btnCancel.TabIndex = 3
+        Me.btnCancel.Text = "取消"
+        '
+        'mFrmPassWord
+        '
+        Me.AcceptButton = Me.btnOK
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.btnCancel
+        Me.ClientSize = New System.Drawing.Size(300, 112)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.btnCancel)
+        Me.Controls.Add(Me.btnOK)
+        Me.Controls.Add(Me.txtPassWord)
+        Me.Controls.Add(Me.lblPassWord)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.Name = "mFrmPassWord"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "パスワード入力"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents lblPassWord As System.Windows.Forms.Label
+    Friend WithEvents txtPassWord As System.Windows.Forms.TextBox
+    Friend WithEvents btnOK As System.Windows.Forms.Button
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+End Class
+End Namespace
