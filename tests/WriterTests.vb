@@ -206,9 +206,6 @@ Public Class WriterTests
             & " || '|' || KOSU || '|' || COMMENT || '|' || IMPORT_FILE FROM TAGTR WHERE KAISYA = 46"))
     End Sub
 
-#If CSVDAO_TEST Then
-    ' INTEGRATION (lead): CsvDao needs ModH0291MH_Main (gobjCommDB, gintIni会社), which compiles only once the
-    ' whole module is in the build. Remove the #If CSVDAO_TEST / #End If lines to include this test.
     <Fact>
     Public Sub CsvDao_FindsAndDeletesTheSlipRowsOfOneImportFileOnly()
         TestDb.Exec("DELETE FROM HACYU WHERE KAISYA = 47")
@@ -228,6 +225,4 @@ Public Class WriterTests
         Assert.Equal("1|1", TestDb.Scalar("SELECT (SELECT COUNT(*) FROM HACYU WHERE KAISYA = 47) || '|' ||" _
                                           & " (SELECT COUNT(*) FROM TAGTR WHERE KAISYA = 47) FROM DUAL"))
     End Sub
-#End If
-
 End Class

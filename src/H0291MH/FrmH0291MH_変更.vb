@@ -16,7 +16,7 @@ Public Class FrmH0291MH_変更
         "Xml更新日", "Xml更新フラグ"}
 
     Private Sub FrmH0291MH_変更_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim objData As Object = mXml画面定義
+        Dim objData As ValueType = mXml画面定義
         For Each idx As Index In [Enum].GetValues(GetType(Index))
             Dim strData() As String = Split(CStr(GetType(XmlData).GetField(m項目(idx - Index.Maker)).GetValue(objData)), ",")
             Dim intRow = dgv項目.Rows.Add(strData.Skip(1).Take(8).ToArray())
@@ -32,7 +32,7 @@ Public Class FrmH0291MH_変更
     End Sub
 
     Private Sub btn保存_Click(sender As Object, e As EventArgs) Handles btn保存.Click
-        Dim objData As Object = mXml画面定義
+        Dim objData As ValueType = mXml画面定義
         For Each row As DataGridViewRow In dgv項目.Rows
             Dim strData() As String = CType(row.Tag, String())
             For intI = 1 To 8

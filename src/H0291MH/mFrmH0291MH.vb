@@ -669,7 +669,7 @@ Public Class mFrmH0291MH
                 Me.Refresh()
 
                 Fkey(1) = True
-                Fkey(3) = False
+                Fkey(3) = True
 
                 SwitchPrintButton()
 

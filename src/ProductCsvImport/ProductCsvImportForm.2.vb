@@ -120,7 +120,7 @@ Partial Public Class ProductCsvImportForm
                     If intChackFlag = 1 Then
                         ' On a match, SNameNm_Check returns the number through intNo. The number
                         ' is copied to mintCOLONO only when the check flag is 1 and column 57's
-                        ' intFlag is 0. mbln有効(57) is set on the shared gobjSyohn, not on the row.
+                        ' intFlag is 0; sub実行処理_Main then updates column 57 with it.
                         If Not (SNameNm_Check(8, .mstrCOLOR, intNo)) Then
                             .mintERR = 1
                             .mstrErr = .mstrErr & "," & MasterErrorMessage(strTitle, .mstrCOLOR)
@@ -331,11 +331,11 @@ Partial Public Class ProductCsvImportForm
                     If Edit Then
                         ' Only while column 13's intFlag is 0 does the name from the code-name
                         ' master replace any text read from column 13. The name is passed through
-                        ' gFncバイトカット with 10.
+                        ' fncTrimByteSize with 10.
                         If gudt項目Data(13).intFlag = 0 Then
                             gobjSyohn.mbln有効(13) = True
                             .mstrCOLOR = GetSNameNm(8, .mintCOLONO).Trim
-                            .mstrCOLOR = gFncバイトカット(.mstrCOLOR, 10)
+                            .mstrCOLOR = fncTrimByteSize(.mstrCOLOR, 10)
                         End If
                     End If
                 Case 58
@@ -354,11 +354,11 @@ Partial Public Class ProductCsvImportForm
                     If Edit Then
                         ' Only while column 14's intFlag is 0 does the name from the code-name
                         ' master replace any text read from column 14. The name is passed through
-                        ' gFncバイトカット with 10.
+                        ' fncTrimByteSize with 10.
                         If gudt項目Data(14).intFlag = 0 Then
                             gobjSyohn.mbln有効(14) = True
                             .mstrSSIZE = GetSNameNm(6, .mintSIZENO).Trim
-                            .mstrSSIZE = gFncバイトカット(.mstrSSIZE, 10)
+                            .mstrSSIZE = fncTrimByteSize(.mstrSSIZE, 10)
                         End If
                     End If
                 Case 59

@@ -337,9 +337,12 @@ Partial Public Class ProductCsvImportForm
                     tmpB = .FncTanakan_Insert配列()
                     If tmpB Then
                         If .FncSyohn_Select_F1280MTA(gdtbSyohn) Then
-                            ' With a fixed store only items 109 and 110 trigger the second select,
-                            ' not items 106 to 108.
-                            If gudt項目Data(109).intFlag = 1 _
+                            ' As in the all-store branch, any ordering item, 106 to 110, triggers the
+                            ' second select.
+                            If gudt項目Data(106).intFlag = 1 _
+                            Or gudt項目Data(107).intFlag = 1 _
+                            Or gudt項目Data(108).intFlag = 1 _
+                            Or gudt項目Data(109).intFlag = 1 _
                             Or gudt項目Data(110).intFlag = 1 Then
                                 If .FncSyohnH_Select_F1280MTA(gdtbSyohnH) = False Then
                                     Return False
@@ -449,11 +452,15 @@ Partial Public Class ProductCsvImportForm
                         '消費税区分が値入れ有なら軽減税率適用区分も値入れする
                         If gudt項目Data(intI).intFlag > 0 Then
                             If gudt項目Data(13).intFlag = 0 Then gobjSyohn配列.mbln有効(13) = True
+                        ElseIf gudt項目Data(13).intFlag > 0 And gudt項目Data(13).intCheck = 1 Then
+                            gobjSyohn配列.mbln有効(57) = True   'カラー名から取ったカラー番号も値入れする
                         End If
                     ElseIf intI = 58 Then
                         If gudt項目Data(intI).intFlag > 0 Then
                             '軽減税率適用区分が値入れ有なら消費税計上区分も値入れする
                             If gudt項目Data(14).intFlag = 0 Then gobjSyohn配列.mbln有効(14) = True
+                        ElseIf gudt項目Data(14).intFlag > 0 And gudt項目Data(14).intCheck = 1 Then
+                            gobjSyohn配列.mbln有効(58) = True   'サイズ名から取ったサイズ番号も値入れする
                         End If
                     End If
             End Select
@@ -519,6 +526,7 @@ Partial Public Class ProductCsvImportForm
                                      )
             RaiseEvent ProgressChanged(1 + gintTenpo_max * 2 + 5)
         Else
+            mtrnOracle.Rollback()
             RaiseEvent FooterMessageChanged("商品実行処理中にエラーが発生しました。" _
                                      , True _
                                      )
@@ -614,7 +622,7 @@ Partial Public Class ProductCsvImportForm
             End If
             .mstrHINBAN(intJ) = gudtSYOHN(intLine).mstrHINBAN
             ' The trimmed name is cut to 30 bytes.
-            .mstrNM(intJ) = gFncバイトカット(Trim(gudtSYOHN(intLine).mstrNM), 30)
+            .mstrNM(intJ) = fncTrimByteSize(Trim(gudtSYOHN(intLine).mstrNM), 30)
             .mintKISETU(intJ) = gudtSYOHN(intLine).mintKISETU
             .mdecUKIN(intJ) = gudtSYOHN(intLine).mdecUKIN
             .mintITAK(intJ) = gudtSYOHN(intLine).mintITAK

@@ -34,11 +34,6 @@ Partial Public Class ProductCsvImportForm
             ' argument is today's date as a yyyyMMdd integer, not a date from the row.
             gudtSYOHN(intLine).mdecDKINS = FncTAX_Comp(gudtSYOHN(intLine).mdecDKIN, True, gintTaxBumon, gintTaxUKubn, CInt(Format(Now(), "yyyyMMdd")), 0)
             gobjSyohn配列.mbln有効(35) = True
-        ElseIf gudtSYOHN(intLine).mdecSDKIN = 0 Then
-            gudtSYOHN(intLine).mdecDKIN = 0
-            gobjSyohn配列.mbln有効(36) = True
-            gudtSYOHN(intLine).mdecDKINS = 0
-            gobjSyohn配列.mbln有効(35) = True
         ElseIf gudt項目Data(114).intFlag = 1 And gudtSYOHN(intLine).mdecSDKINS > 0 Then
             ' SDKINS is converted with False before the surcharges are added. DKINS is then
             ' recomputed from the result, so it need not equal SDKINS.
@@ -54,11 +49,6 @@ Partial Public Class ProductCsvImportForm
             gobjSyohn配列.mbln有効(45) = True
             gudtSYOHN(intLine).mdecDKINS1 = FncTAX_Comp(gudtSYOHN(intLine).mdecDKIN1, True, gintTaxBumon, gintTaxUKubn, CInt(Format(Now(), "yyyyMMdd")), 0)
             gobjSyohn配列.mbln有効(44) = True
-        ElseIf gudtSYOHN(intLine).mdecSDKIN1 = 0 Then
-            gudtSYOHN(intLine).mdecDKIN1 = 0
-            gobjSyohn配列.mbln有効(45) = True
-            gudtSYOHN(intLine).mdecDKINS1 = 0
-            gobjSyohn配列.mbln有効(44) = True
         ElseIf gudt項目Data(116).intFlag = 1 And gudtSYOHN(intLine).mdecSDKINS1 > 0 Then
             gudtSYOHN(intLine).mdecDKIN1 = FncTAX_Comp(gudtSYOHN(intLine).mdecSDKINS1, False, gintTaxBumon, gintTaxUKubn, CInt(Format(Now(), "yyyyMMdd")), 0) + gudtSYOHN(intLine).mdecBUDUMI_PKIN1 + gudtSYOHN(intLine).mintBUDUMI_KIN
             gobjSyohn配列.mbln有効(45) = True
@@ -72,11 +62,6 @@ Partial Public Class ProductCsvImportForm
             gobjSyohn配列.mbln有効(50) = True
             gudtSYOHN(intLine).mdecDKINS2 = FncTAX_Comp(gudtSYOHN(intLine).mdecDKIN2, True, gintTaxBumon, gintTaxUKubn, CInt(Format(Now(), "yyyyMMdd")), 0)
             gobjSyohn配列.mbln有効(49) = True
-        ElseIf gudtSYOHN(intLine).mdecSDKIN2 = 0 Then
-            gudtSYOHN(intLine).mdecDKIN2 = 0
-            gobjSyohn配列.mbln有効(50) = True
-            gudtSYOHN(intLine).mdecDKINS2 = 0
-            gobjSyohn配列.mbln有効(49) = True
         ElseIf gudt項目Data(118).intFlag = 1 And gudtSYOHN(intLine).mdecSDKINS2 > 0 Then
             gudtSYOHN(intLine).mdecDKIN2 = FncTAX_Comp(gudtSYOHN(intLine).mdecSDKINS2, False, gintTaxBumon, gintTaxUKubn, CInt(Format(Now(), "yyyyMMdd")), 0) + gudtSYOHN(intLine).mdecBUDUMI_PKIN2 + gudtSYOHN(intLine).mintBUDUMI_KIN
             gobjSyohn配列.mbln有効(50) = True
@@ -89,11 +74,6 @@ Partial Public Class ProductCsvImportForm
             gudtSYOHN(intLine).mdecTDKIN = gudtSYOHN(intLine).mdecTSDKIN + gudtSYOHN(intLine).mdecBUDUMI_TPKIN + gudtSYOHN(intLine).mintBUDUMI_KIN
             gobjSyohn配列.mbln有効(40) = True
             gudtSYOHN(intLine).mdecTDKINS = FncTAX_Comp(gudtSYOHN(intLine).mdecTDKIN, True, gintTaxBumon, gintTaxUKubn, CInt(Format(Now(), "yyyyMMdd")), 0)
-            gobjSyohn配列.mbln有効(39) = True
-        ElseIf gudtSYOHN(intLine).mdecTSDKIN = 0 Then
-            gudtSYOHN(intLine).mdecTDKIN = 0
-            gobjSyohn配列.mbln有効(40) = True
-            gudtSYOHN(intLine).mdecTDKINS = 0
             gobjSyohn配列.mbln有効(39) = True
         ElseIf gudt項目Data(120).intFlag = 1 And gudtSYOHN(intLine).mdecTSDKINS > 0 Then
             gudtSYOHN(intLine).mdecTDKIN = FncTAX_Comp(gudtSYOHN(intLine).mdecTSDKINS, False, gintTaxBumon, gintTaxUKubn, CInt(Format(Now(), "yyyyMMdd")), 0) + gudtSYOHN(intLine).mdecBUDUMI_TPKIN + gudtSYOHN(intLine).mintBUDUMI_KIN

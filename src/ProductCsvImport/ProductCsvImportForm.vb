@@ -223,6 +223,17 @@ Partial Public Class ProductCsvImportForm
             .Xml発注停止 = mXml画面定義.Xml発注停止
             .Xml発注点 = mXml画面定義.Xml発注点
             .Xml適正在庫 = mXml画面定義.Xml適正在庫
+            .Xmlパーセント歩積み = mXml画面定義.Xmlパーセント歩積み
+            .Xml金額歩積み = mXml画面定義.Xml金額歩積み
+            .Xml歩積みフラグ = mXml画面定義.Xml歩積みフラグ
+            .Xml素原価込 = mXml画面定義.Xml素原価込
+            .Xml素原価 = mXml画面定義.Xml素原価
+            .Xml素原価1込 = mXml画面定義.Xml素原価1込
+            .Xml素原価1 = mXml画面定義.Xml素原価1
+            .Xml素原価2込 = mXml画面定義.Xml素原価2込
+            .Xml素原価2 = mXml画面定義.Xml素原価2
+            .Xml特素原価込 = mXml画面定義.Xml特素原価込
+            .Xml特素原価 = mXml画面定義.Xml特素原価
             .Xml読込ファイル = mXml画面定義.Xml読込ファイル
             .Xml正常ファイル = mXml画面定義.Xml正常ファイル
             .Xmlエラーファイル = mXml画面定義.Xmlエラーファイル
@@ -366,7 +377,7 @@ Partial Public Class ProductCsvImportForm
         For Each csv As CsvModel In data
 
             '読込んだ行から条件に当てはめる文字列'文字列処理
-            strCSV_Buffer = $"{csv.Siire},{csv.Tanto},{csv.Hinban},{csv.SyohnName},{csv.Bumon},{csv.Jan},{csv.Kisetsu},{csv.Maker},{csv.ClassCd},{csv.BudumiFlg},{csv.BudumiP},{csv.BudumiKin},{csv.SSize},{csv.Color},{csv.Irisu},{csv.Dkin},{csv.Ukin_n},{csv.Memo}"
+            strCSV_Buffer = $"{csv.Siire}{vbTab}{csv.Tanto}{vbTab}{csv.Hinban}{vbTab}{csv.SyohnName}{vbTab}{csv.Bumon}{vbTab}{csv.Jan}{vbTab}{csv.Kisetsu}{vbTab}{csv.Maker}{vbTab}{csv.ClassCd}{vbTab}{csv.BudumiFlg}{vbTab}{csv.BudumiP}{vbTab}{csv.BudumiKin}{vbTab}{csv.SSize}{vbTab}{csv.Color}{vbTab}{csv.Irisu}{vbTab}{csv.Dkin}{vbTab}{csv.Ukin_n}{vbTab}{csv.Memo}"
 
             '件数カウント＆エリア確保
             intLine = intLine + 1
@@ -412,8 +423,8 @@ Partial Public Class ProductCsvImportForm
 
         FncCSV_Data_処理 = True
 
-        ' カンマでエリアの分割
-        Str_Array = Split(strData, ",")
+        ' タブでエリアの分割（名称などのカンマで列がずれない）
+        Str_Array = Split(strData, vbTab)
 
         ' CSV構造体にNullを代入
         Call SubGobjSyohn_New(intLine)

@@ -9,6 +9,8 @@ Namespace Oracle.DataAccess.Client
         Inherits DbConnection
 
         Friend ReadOnly Inner As MySqlConnection
+        ' As in Oracle, a command on this connection takes part in its open transaction.
+        Friend Active As OracleTransaction
 
         Public Sub New()
             Inner = New MySqlConnection()
@@ -73,7 +75,8 @@ Namespace Oracle.DataAccess.Client
         End Function
 
         Protected Overrides Function BeginDbTransaction(isolationLevel As IsolationLevel) As DbTransaction
-            Return New OracleTransaction(Me, Inner.BeginTransaction(isolationLevel))
+            Active = New OracleTransaction(Me, Inner.BeginTransaction(isolationLevel))
+            Return Active
         End Function
 
         Protected Overrides Function CreateDbCommand() As DbCommand
@@ -111,10 +114,12 @@ Namespace Oracle.DataAccess.Client
 
         Public Overrides Sub Commit()
             Inner.Commit()
+            _connection.Active = Nothing
         End Sub
 
         Public Overrides Sub Rollback()
             Inner.Rollback()
+            _connection.Active = Nothing
         End Sub
     End Class
 
@@ -233,11 +238,12 @@ Namespace Oracle.DataAccess.Client
             Return New OracleDataReader(Ready().ExecuteReader(behavior))
         End Function
 
-        ' Hands the command to MySqlConnector: the inner connection and transaction, and the
+        ' Hands the command to MySqlConnector: the inner connection and transaction (the
+        ' connection's open one when none is set), and the
         ' Oracle bind markers (:name) rewritten as MySqlConnector's (@name).
         Private Function Ready() As MySqlCommand
             _inner.Connection = _connection.Inner
-            _inner.Transaction = If(_transaction Is Nothing, Nothing, _transaction.Inner)
+            _inner.Transaction = If(If(_transaction, _connection.Active)?.Inner, Nothing)
             _inner.CommandText = ToAtMarkers(CommandText)
             For Each p As MySqlParameter In _inner.Parameters
                 If p.ParameterName.StartsWith(":") Then p.ParameterName = "@" & p.ParameterName.Substring(1)

@@ -100,6 +100,7 @@ Partial Public Class mFrmH0291MT
     Public Sub sub確認()
         Dim frmHC As Form = New FrmH0291MT_変更
 
+        CType(frmHC, FrmH0291MT_変更).mXml画面定義 = mXml画面定義
         CType(frmHC, FrmH0291MT_変更).gblnRead_only = True
         frmHC.ShowDialog()
     End Sub
@@ -147,12 +148,14 @@ Partial Public Class mFrmH0291MT
         CType(frmHC, FrmH0291MT_変更).mXml画面定義.Xml季節 = mXml画面定義.Xml季節
         CType(frmHC, FrmH0291MT_変更).mXml画面定義.Xmlカラー名称 = mXml画面定義.Xmlカラー名称
         CType(frmHC, FrmH0291MT_変更).mXml画面定義.Xmlサイズ名称 = mXml画面定義.Xmlサイズ名称
+        CType(frmHC, FrmH0291MT_変更).mXml画面定義.Xmlタグ番号 = mXml画面定義.Xmlタグ番号
 
         CType(frmHC, FrmH0291MT_変更).mXml画面定義.Xml読込ファイル = mXml画面定義.Xml読込ファイル
         CType(frmHC, FrmH0291MT_変更).mXml画面定義.Xml正常ファイル = mXml画面定義.Xml正常ファイル
         CType(frmHC, FrmH0291MT_変更).mXml画面定義.Xmlエラーファイル = mXml画面定義.Xmlエラーファイル
 
         CType(frmHC, FrmH0291MT_変更).mXml画面定義.Xml帳票ヘッダーA = mXml画面定義.Xml帳票ヘッダーA
+        CType(frmHC, FrmH0291MT_変更).mXml画面定義.Xml帳票ヘッダーB = mXml画面定義.Xml帳票ヘッダーB
         CType(frmHC, FrmH0291MT_変更).mXml画面定義.Xmlプリンター = mXml画面定義.Xmlプリンター
 
 
@@ -194,7 +197,7 @@ Partial Public Class mFrmH0291MT
             row("HINBAN") = hacyu.mstrHINBAN
             row("COLOR") = hacyu.mstrCOLOR
             row("SSIZE") = hacyu.mstrSSIZE
-            row("JAN_NM") = GetNM_MyTable(gdtbBumon, hacyu.mintBUMON)
+            row("JAN_NM") = hacyu.mstrNM
             row("TENPO_NM") = GetNM_MyTable(gdtbTenpo, hacyu.mintTENPO)
             row("SIIRE_NM") = GetNM_MyTable(gdtbSiire, hacyu.mintSIIRE)
             row("TANTO_NM") = GetNM_MyTable(gdtbTanto, hacyu.mlngTANTO)
@@ -1526,8 +1529,8 @@ Partial Public Class mFrmH0291MT
 
         Next
 
-        ' Writes the slip still buffered after the last line; its result becomes the return value.
-        Fnc実行処理 = FncHACYU_Write()
+        ' Unless a write failed, writes the slip still buffered after the last line; its result becomes the return value.
+        If Fnc実行処理 Then Fnc実行処理 = FncHACYU_Write()
 
         ' Clear the buffer so the next run starts empty.
         Call SubData_New()
