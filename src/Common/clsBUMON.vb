@@ -52,13 +52,6 @@ Namespace clsBUMON
             End Try
         End Function
 
-        'パラメータ（:名前）を付ける
-        Private Sub subParam(ByVal cmdMate As OracleCommand, ByVal strName As String, ByVal objValue As Object)
-            Dim prm = cmdMate.CreateParameter()
-            prm.ParameterName = strName
-            prm.Value = objValue
-            cmdMate.Parameters.Add(prm)
-        End Sub
 
     End Class
 End Namespace

@@ -85,13 +85,6 @@ Public Class mfrmMASTER_GET
         End Try
     End Sub
 
-    Private Sub subParam(ByVal cmdMate As OracleCommand, ByVal strName As String, ByVal objValue As Object)
-        Dim prmMate As System.Data.Common.DbParameter = cmdMate.CreateParameter()
-        prmMate.ParameterName = strName
-        prmMate.Value = objValue
-        cmdMate.Parameters.Add(prmMate)
-    End Sub
-
     '選択された行のコードを返して閉じる
     Private Sub subSelect()
         If lvwMaster.SelectedItems.Count = 0 Then
