@@ -27,11 +27,11 @@ Public Class CsvLoaderTests
         Return path
     End Function
 
-    ' One detail row: number, 品番 .. 定価 in B-V, stores in W and X, total in Y, delivery date in Z.
+    ' One detail row: number, 品番 .. 定価 in B-V (売価 in S), stores in W and X, total in Y, delivery date in Z.
     Private Shared Function Detail(no As String, hinban As String, dkin As String, kosu1 As String, kosu2 As String) As String
         Dim cells = Enumerable.Repeat("", 26).ToArray()
         cells(0) = no : cells(1) = hinban : cells(2) = "シャツ" : cells(3) = "12"
-        cells(17) = dkin : cells(21) = "2000"
+        cells(17) = dkin : cells(18) = "1800" : cells(21) = "2000"
         cells(22) = kosu1 : cells(23) = kosu2 : cells(24) = "5" : cells(25) = "20261220"
         Return String.Join(",", cells.Select(Function(c) If(c.Contains(","), """" & c & """", c)))
     End Function
@@ -52,6 +52,7 @@ Public Class CsvLoaderTests
         Assert.Equal("支店", loader.TenpoName(2))
         Assert.Equal("B-200", loader.Hinban(2))
         Assert.Equal("1200", loader.Dkin(1))
+        Assert.Equal("1800", loader.Ukins(1))
         Assert.Equal("3", loader.Kosu(1, 2))
         Assert.Equal("5", loader.Total(1))
         Assert.Equal("20261220", loader.NDate(1))

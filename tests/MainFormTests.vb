@@ -100,4 +100,11 @@ Public Class MainFormTests
         Assert.Equal("1|0|1", $"{gstrCSV_File_Co}|{gintOK_Co}|{gintNG_Co}")
         Assert.Contains("店舗", gudtHAIBN(1).mstrErr)
     End Sub
+
+    <Fact>
+    Public Sub MasterLoad_FirstQueryFailing_ReturnsFalse()
+        ' A new window has no reader yet when its first master query fails.
+        Dim frmNew = TestDb.StartMain()
+        Assert.False(TestDb.CallMain(frmNew, "FncSQL_Read_Exec_Table", "SELECT CD FROM NO_SUCH_TABLE", New DataTable))
+    End Sub
 End Class

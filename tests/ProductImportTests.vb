@@ -123,15 +123,18 @@ Public Class ProductImportTests
 
     <Fact>
     Public Sub MissingJan_TwoRowsGetTwoCodesInThePrefixRangeWithValidCheckDigits()
-        Dim models = {Row("A-1", prefix:=4912345), Row("A-2", prefix:=4912345)}
+        Dim models = {Row("A-1", prefix:=4912345), Row("A-2", prefix:=4912345), Row("A-3", prefix:=4512345)}
         Assert.True(Import(models))
 
         Dim jans = models.Select(Function(m) m.Jan).ToArray()
         Assert.NotEqual(jans(0), jans(1))
-        Assert.All(jans, Sub(j)
-                             Assert.InRange(j, 4912345000000, 4912345999999)
-                             Assert.True(CheckDigitOk(j))
-                         End Sub)
+        Assert.All(jans.Take(2), Sub(j)
+                                     Assert.InRange(j, 4912345000000, 4912345999999)
+                                     Assert.True(CheckDigitOk(j))
+                                 End Sub)
+        ' A row under another prefix gets a code in its own range.
+        Assert.InRange(jans(2), 4512345000000, 4512345999999)
+        Assert.True(CheckDigitOk(jans(2)))
         Assert.Equal(jans.OrderBy(Function(j) j),
                      Rows($"SELECT CD FROM SYOHN WHERE KAISYA = {K} ORDER BY CD").Cast(Of DataRow).Select(Function(r) CLng(r(0))))
     End Sub

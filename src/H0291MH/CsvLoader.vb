@@ -213,7 +213,7 @@ Public Class CsvLoader
     End Property
     Public ReadOnly Property Ukins(detailNo As Integer) As String
         Get
-            Return Detail("T", detailNo)
+            Return Detail("S", detailNo)
         End Get
     End Property
     Public ReadOnly Property Ukin_n(detailNo As Integer) As String

@@ -2275,7 +2275,7 @@ Public Class mFrmH0291MH
             '2011/09/17 end
             FncSQL_Read_Exec_Table = False
         End Try
-        mdrdMate.Close()
+        If mdrdMate IsNot Nothing Then mdrdMate.Close()
 
 
     End Function

@@ -545,7 +545,7 @@ Partial Public Class ProductCsvImportForm
                         .mstrErr = .mstrErr & "," & InvalidErrorMessage(strTitle, .mintHKUBN)
                     End If
                 Case 107
-                    .mdecHALOT = CInt(Trim(strData))
+                    .mdecHALOT = CDec(Trim(strData))
                 Case 108
                     .mintHATDATE = CInt(Trim(strData))
                     If intChackFlag = 1 Then

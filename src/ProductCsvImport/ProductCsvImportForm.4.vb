@@ -604,7 +604,7 @@ Partial Public Class ProductCsvImportForm
         End If
 
         If mXml画面定義.Xml素原価2 = Nothing Then
-            strWK2 = "Dummy,                素原価1(税抜),0000,000,00000,001,0000,0011,,"
+            strWK2 = "Dummy,                素原価2(税抜),0000,000,00000,001,0000,0011,,"
             strWk = Split(strWK2, ",")
             Call sub各項目定義変換処理(strWk, 119)
         Else

@@ -519,7 +519,7 @@ Partial Public Class ProductCsvImportForm
             gobjCommDB.psbログ出力ERR(gstrPGMID, strSQL, Nothing)
         End Try
 
-        mdrdMate.Close()
+        If mdrdMate IsNot Nothing Then mdrdMate.Close()
 
         Return intNextVal
 

@@ -83,8 +83,8 @@ Partial Public Class ProductCsvImportForm
 #End Region
 
     ''' <summary>
-    ''' Start point for the next automatic JAN search under a prefix; 0 means start from the range
-    ''' start.
+    ''' Start point for the next automatic JAN search under a prefix; a value outside the prefix's
+    ''' range (0 when an import starts) means start from the range start.
     ''' </summary>
     Private tmpJanFrom As Long
 
@@ -97,6 +97,7 @@ Partial Public Class ProductCsvImportForm
         ' Read-only mode opens the same change form, only for viewing.
         frmSub.gblnRead_only = True
         frmSub.ShowDialog()
+        frmSub.Dispose()
 
     End Sub
 
@@ -243,6 +244,7 @@ Partial Public Class ProductCsvImportForm
 
         frmSub.gblnRead_only = False
         frmSub.ShowDialog()
+        frmSub.Dispose()
 
         ' The sub form sets this flag when a change was saved; it is read after the modal dialog
         ' closes.
@@ -505,9 +507,9 @@ Partial Public Class ProductCsvImportForm
                             gudtSYOHN(intLine).mlngCD = .mudtSYOHN(0).mlngCD
                         Else
                             ' Each new code under a prefix starts its search from the code given
-                            ' to the previous new row; tmpJanFrom is one value for every row of
-                            ' the import and is reset only when an import starts.
-                            gudtSYOHN(intLine).mlngCD = .FncAuto_JAN_Get(If(tmpJanFrom = 0, janFrom, tmpJanFrom), janTo)
+                            ' to the previous new row, when that code lies in this prefix's range;
+                            ' otherwise from the range start.
+                            gudtSYOHN(intLine).mlngCD = .FncAuto_JAN_Get(If(tmpJanFrom < janFrom OrElse tmpJanFrom > janTo, janFrom, tmpJanFrom), janTo)
                             tmpJanFrom = gudtSYOHN(intLine).mlngCD
                         End If
                     End With
