@@ -1459,7 +1459,7 @@ Public Class mFrmH0291MH
 
         FncCSV読込処理 = True
         Dim KOSU_Head As Integer = 0
-        ' Must be set before any row is checked, because FncFncCSV_Data_Set copies gintERRType
+        ' Must be set before any row is checked, because FncCSV_Data_Set copies gintERRType
         ' into mintERR for pseudo-item 90 and for master-check failures.
         ModH0291MH_Main.gintERRType = 9
         ModH0291MH_Main.gintOK_Co = 0       'OK件数の初期化
@@ -1549,8 +1549,8 @@ Public Class mFrmH0291MH
         ' pseudo-items 92 and 91, and none of its fields is checked. With the default layout the
         ' minimum is 7, which CreateCsv always produces.
         If strCSV_Data.Length < gintMax_HACYUcolam Then
-            FncFncCSV_Data_Set(intLine, 92, "9")
-            FncFncCSV_Data_Set(intLine, 91, FormatErrorMessage(strCSV_Data.Length))
+            FncCSV_Data_Set(intLine, 92, "9")
+            FncCSV_Data_Set(intLine, 91, FormatErrorMessage(strCSV_Data.Length))
             FncCSV_Data_処理 = False
         Else
             ' Columns are visited in file order and matched to items by their 1-based intColam.
@@ -1560,7 +1560,7 @@ Public Class mFrmH0291MH
                     If Not (gudt項目Data(intJ).intFlag = 1) Then Continue For
                     If Not (gudt項目Data(intJ).intColam = intI + 1) Then Continue For
 
-                    ' Failures are recorded on the row by FncFncCSV_Data_Set rather than through
+                    ' Failures are recorded on the row by FncCSV_Data_Set rather than through
                     ' the return value. Every configured column is checked, and each failure adds
                     ' its own message.
                     If Not FncCSV_Data_Check_Main(intLine, intJ, strCSV_Data(intI).Replace(Chr(34), "").Trim) Then
@@ -1607,8 +1607,8 @@ Public Class mFrmH0291MH
                     strData = "0"
                 End If
             Else
-                FncFncCSV_Data_Set(intLine, 90, "1")
-                FncFncCSV_Data_Set(intLine, 91, NullErrorMessage(strItem))
+                FncCSV_Data_Set(intLine, 90, "1")
+                FncCSV_Data_Set(intLine, 91, NullErrorMessage(strItem))
             End If
             Exit Function
         End If
@@ -1616,24 +1616,24 @@ Public Class mFrmH0291MH
         ' The numeric check must run before the zero and byte checks, because those call CLng on
         ' the text and would throw on non-numeric input.
         If Not FncNumeric_check(strData, intNumeric) Then
-            FncFncCSV_Data_Set(intLine, 90, "1")
-            FncFncCSV_Data_Set(intLine, 91, NumericErrorMessage(strItem))
+            FncCSV_Data_Set(intLine, 90, "1")
+            FncCSV_Data_Set(intLine, 91, NumericErrorMessage(strItem))
             Exit Function
         End If
 
         If Not FncZero_check(strData, intZero, intNumeric) Then
-            FncFncCSV_Data_Set(intLine, 90, "1")
-            FncFncCSV_Data_Set(intLine, 91, ZeroErrorMessage(strItem))
+            FncCSV_Data_Set(intLine, 90, "1")
+            FncCSV_Data_Set(intLine, 91, ZeroErrorMessage(strItem))
             Exit Function
         End If
 
         If Not FncByte_check(strData, intByte, intNumeric) Then
-            FncFncCSV_Data_Set(intLine, 90, "1")
-            FncFncCSV_Data_Set(intLine, 91, ByteErrorMessage(strItem))
+            FncCSV_Data_Set(intLine, 90, "1")
+            FncCSV_Data_Set(intLine, 91, ByteErrorMessage(strItem))
             Exit Function
         End If
 
-        FncFncCSV_Data_Set(intLine, intXml, strData)
+        FncCSV_Data_Set(intLine, intXml, strData)
 
     End Function
 
@@ -1686,11 +1686,11 @@ Public Class mFrmH0291MH
         End If
     End Function
 
-    Private Function FncFncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
+    Private Function FncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
         Dim strItem As String = ""
         Dim intCheck As Integer = 0
 
-        FncFncCSV_Data_Set = True
+        FncCSV_Data_Set = True
 
         ' Item numbers 90 to 92 are pseudo-items with no layout entry. 90 and 92 mark the row as
         ' failed and 91 appends a message. The item name and check flag are therefore read only

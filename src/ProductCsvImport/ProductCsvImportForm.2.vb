@@ -5,10 +5,10 @@ Partial Public Class ProductCsvImportForm
     '------------------------------------------------------------------------------------
     ' FORMＣＳＶのデータセット（次の行へ）
     '
-    Private Function FncFncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
+    Private Function FncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
         ' The result is never set to False here. Every problem is recorded on the row in mintERR
         ' and mstrErr, so callers must read those fields rather than the return value.
-        FncFncCSV_Data_Set = True
+        FncCSV_Data_Set = True
         Dim intChackFlag As Integer
         Dim strTitle As String = ""
 
@@ -592,7 +592,7 @@ Partial Public Class ProductCsvImportForm
             End Select
         End With
 
-        Return FncFncCSV_Data_Set
+        Return FncCSV_Data_Set
     End Function
 End Class
 End Namespace

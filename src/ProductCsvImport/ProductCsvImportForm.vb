@@ -434,9 +434,9 @@ Partial Public Class ProductCsvImportForm
         ' 項目数のチェック
         If UBound(Str_Array) + 1 < gintMax_colam Then
             ' エラーフラグをセット
-            Call FncFncCSV_Data_Set(intLine, 192, "9")
+            Call FncCSV_Data_Set(intLine, 192, "9")
             ' エラー理由をセット
-            Call FncFncCSV_Data_Set(intLine, 191, FormatErrorMessage((UBound(Str_Array) + 1)))
+            Call FncCSV_Data_Set(intLine, 191, FormatErrorMessage((UBound(Str_Array) + 1)))
             ' The function exits here, so this row is counted once and never reaches the OK/NG
             ' count at the end.
             gintNG_Co = gintNG_Co + 1
@@ -599,31 +599,31 @@ Partial Public Class ProductCsvImportForm
                 If rc = True Then
 
                     ' 各種データのセット
-                    Call FncFncCSV_Data_Set(intLine, intXml, strData)
+                    Call FncCSV_Data_Set(intLine, intXml, strData)
 
                 Else
 
                     ' エラーフラグをセット
-                    Call FncFncCSV_Data_Set(intLine, 190, "1")
+                    Call FncCSV_Data_Set(intLine, 190, "1")
                     ' エラー理由をセット
-                    Call FncFncCSV_Data_Set(intLine, 191, ByteErrorMessage(strName))
+                    Call FncCSV_Data_Set(intLine, 191, ByteErrorMessage(strName))
 
                 End If
 
             Else
 
                 ' エラーフラグをセット
-                Call FncFncCSV_Data_Set(intLine, 190, "1")
+                Call FncCSV_Data_Set(intLine, 190, "1")
                 ' エラー理由をセット
-                Call FncFncCSV_Data_Set(intLine, 191, ZeroErrorMessage(strName))
+                Call FncCSV_Data_Set(intLine, 191, ZeroErrorMessage(strName))
 
             End If
 
         Else
 
             ' エラーフラグ設定
-            Call FncFncCSV_Data_Set(intLine, 190, "1")
-            Call FncFncCSV_Data_Set(intLine, 191, NumericErrorMessage(strName))
+            Call FncCSV_Data_Set(intLine, 190, "1")
+            Call FncCSV_Data_Set(intLine, 191, NumericErrorMessage(strName))
 
         End If
 

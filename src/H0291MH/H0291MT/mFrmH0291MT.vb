@@ -453,8 +453,8 @@ Partial Public Class mFrmH0291MT
         ' read.
         If astrData.Length <> gintMax_HACYUcolam Then
 
-            FncFncCSV_Data_Set(intLine, 92, "9")
-            FncFncCSV_Data_Set(intLine, 91, FormatErrorMessage(astrData.Length))
+            FncCSV_Data_Set(intLine, 92, "9")
+            FncCSV_Data_Set(intLine, 91, FormatErrorMessage(astrData.Length))
             FncCSV_Data_処理 = False
 
         Else
@@ -524,8 +524,8 @@ Partial Public Class mFrmH0291MT
                 End If
             Else
 
-                FncFncCSV_Data_Set(intLine, 90, "1")
-                FncFncCSV_Data_Set(intLine, 91, NullErrorMessage(strname))
+                FncCSV_Data_Set(intLine, 90, "1")
+                FncCSV_Data_Set(intLine, 91, NullErrorMessage(strname))
             End If
 
         Else
@@ -535,18 +535,18 @@ Partial Public Class mFrmH0291MT
             If FncNumeric_check(strData, intNumeric) = True Then
                 If FncZero_check(strData, intZero, intNumeric) = True Then
                     If FncByte_check(strData, intByte, intNumeric) = True Then
-                        Call FncFncCSV_Data_Set(intLine, intxml, strData)
+                        Call FncCSV_Data_Set(intLine, intxml, strData)
                     Else
-                        FncFncCSV_Data_Set(intLine, 90, "1")
-                        FncFncCSV_Data_Set(intLine, 91, ByteErrorMessage(strname))
+                        FncCSV_Data_Set(intLine, 90, "1")
+                        FncCSV_Data_Set(intLine, 91, ByteErrorMessage(strname))
                     End If
                 Else
-                    FncFncCSV_Data_Set(intLine, 90, "1")
-                    FncFncCSV_Data_Set(intLine, 91, ZeroErrorMessage(strname))
+                    FncCSV_Data_Set(intLine, 90, "1")
+                    FncCSV_Data_Set(intLine, 91, ZeroErrorMessage(strname))
                 End If
             Else
-                FncFncCSV_Data_Set(intLine, 90, "1")
-                FncFncCSV_Data_Set(intLine, 91, NumericErrorMessage(strname))
+                FncCSV_Data_Set(intLine, 90, "1")
+                FncCSV_Data_Set(intLine, 91, NumericErrorMessage(strname))
             End If
         End If
 
@@ -612,11 +612,11 @@ Partial Public Class mFrmH0291MT
     ''' Stores a checked value on the order line for layout item intXml and runs that item's master
     ''' or range check.
     ''' </summary>
-    Private Function FncFncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
+    Private Function FncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
         Dim strname As String = ""
         Dim intCheck As Integer = 0
 
-        FncFncCSV_Data_Set = True
+        FncCSV_Data_Set = True
 
         ' Codes 90 and above are pseudo items with no layout entry. 90 sets the line's error to
         ' gintERRType, 91 appends a message, and 92 sets error 9.
