@@ -20,11 +20,11 @@ Public Class FrmH0291MH_設定
     End Sub
 
     Private Sub btn発注確認_Click(sender As Object, e As EventArgs) Handles btn発注確認.Click
-        frmMain.mH0921MT.sub確認()
+        frmMain.mH0291MT.sub確認()
     End Sub
 
     Private Sub btn発注変更_Click(sender As Object, e As EventArgs) Handles btn発注変更.Click
-        frmMain.mH0921MT.sub変更()
+        frmMain.mH0291MT.sub変更()
     End Sub
 
     Private Sub btn配分変更_Click(sender As Object, e As EventArgs) Handles btn配分変更.Click

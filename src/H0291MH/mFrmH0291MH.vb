@@ -10,7 +10,7 @@ Public Class mFrmH0291MH
     Private Const RegexFormat As String = "\d{1,13}_\d{1,6}_\d{8}.CSV"
 
     Public mH1280MTA As ProductCsvImport.ProductCsvImportForm = New ProductCsvImport.ProductCsvImportForm
-    Public mH0921MT As H0291MH.H0291MT.mFrmH0291MT = New H0291MH.H0291MT.mFrmH0291MT
+    Public mH0291MT As H0291MH.H0291MT.mFrmH0291MT = New H0291MH.H0291MT.mFrmH0291MT
 
     Public Event ProgressInitialize(Maximum As Integer)
     Public Event ProgressChanged(Value As Integer)
@@ -363,9 +363,9 @@ Public Class mFrmH0291MH
         ' messages from each appear in the one footer.
         AddHandler mH1280MTA.ProgressChanged, AddressOf ProgressChangedHandler
         AddHandler mH1280MTA.FooterMessageChanged, AddressOf FooterMessageChangedHandler
-        AddHandler mH0921MT.ProgressInitialize, AddressOf ProgressInitializeHandler
-        AddHandler mH0921MT.ProgressChanged, AddressOf ProgressChangedHandler
-        AddHandler mH0921MT.FooterMessageChanged, AddressOf FooterMessageChangedHandler
+        AddHandler mH0291MT.ProgressInitialize, AddressOf ProgressInitializeHandler
+        AddHandler mH0291MT.ProgressChanged, AddressOf ProgressChangedHandler
+        AddHandler mH0291MT.FooterMessageChanged, AddressOf FooterMessageChangedHandler
         AddHandler ProgressInitialize, AddressOf ProgressInitializeHandler
         AddHandler ProgressChanged, AddressOf ProgressChangedHandler
         AddHandler FooterMessageChanged, AddressOf FooterMessageChangedHandler
@@ -385,7 +385,7 @@ Public Class mFrmH0291MH
         ' and line flags into the result panels.
         subXml_画面定義_Read()
         mH1280MTA.subXml_画面定義_Read()
-        mH0921MT.subXml_画面定義_Read()
+        mH0291MT.subXml_画面定義_Read()
         CntHP.mcntHP_Init()
         CntFP.mcntFP_Init()
 
@@ -687,7 +687,7 @@ Public Class mFrmH0291MH
                 If sub実行() Then
                     ' The PDF and CSV are produced only after a successful run, from the order
                     ' importer's report data.
-                    uDt = mH0921MT.GetReportData()
+                    uDt = mH0291MT.GetReportData()
                     Me.OutputPdf(uDt)
                     Me.OutputCsv(uDt)
                 End If
@@ -1047,7 +1047,7 @@ Public Class mFrmH0291MH
         End Try
 
         mH1280MTA.FncCSV読込処理(models)
-        mH0921MT.FncCSV読込処理(models)
+        mH0291MT.FncCSV読込処理(models)
         FncCSV読込処理(models)
     End Sub
 
@@ -1330,7 +1330,7 @@ Public Class mFrmH0291MH
                     csvs.Add(String.Empty)
                 End If
                 If H0291MH.H0291MT.ModH0291MT_Main.gintNG_Co > 0 Then
-                    csvs.AddRange(mH0921MT.CSV書出())
+                    csvs.AddRange(mH0291MT.CSV書出())
                     csvs.Add(String.Empty)
                 End If
                 If gintNG_Co > 0 Then
@@ -2404,7 +2404,7 @@ Public Class mFrmH0291MH
     Private Function sub実行() As Boolean
         If _IsRegisteredFile AndAlso Not DeleteRegesterdFile() Then Return False
         If Not mH1280MTA.sub実行処理() Then Return False
-        If Not mH0921MT.Fnc実行処理() Then Return False
+        If Not mH0291MT.Fnc実行処理() Then Return False
         Return Fnc実行処理()
     End Function
 

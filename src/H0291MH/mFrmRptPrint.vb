@@ -40,7 +40,7 @@ Namespace H0291MH
                 csvs.Add(String.Empty)
             End If
             If H0291MH.H0291MT.ModH0291MT_Main.gintNG_Co > 0 Then
-                csvs.AddRange(frmMain.mH0921MT.CSV書出())
+                csvs.AddRange(frmMain.mH0291MT.CSV書出())
                 csvs.Add(String.Empty)
             End If
             If gintNG_Co > 0 Then
