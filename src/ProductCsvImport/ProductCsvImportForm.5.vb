@@ -53,7 +53,7 @@ Partial Public Class ProductCsvImportForm
             gudt項目Data(i).intSyohnAuto = strData(8)
         End If
     End Sub
-    Private Sub ApplyCommandItemDefinition(ByVal strData() As String)
+    Private Sub subＣｏｍｍａｎｄ項目定義変換処理(ByVal strData() As String)
 
     End Sub
     ''' <summary>
