@@ -569,16 +569,16 @@ Public Class mFrmH0291MH
         CntFP.cntsubFP_Disp(5)
 
         Select Case e
-            Case 1 'END
+            Case C_終了 'END
                 Me.Close()
-            Case 3 '中止
+            Case C_中止 '中止
                 sub画面初期化()
-            Case 5   'エラー一覧表示
+            Case C_表示   'エラー一覧表示
                 Dim frmRpt As New mFrmRptPrint
                 gintPrintType = 1
                 frmRpt.ShowDialog()
                 frmRpt = Nothing
-            Case 6   'エラーリストプレビュー
+            Case C_印字   'エラーリストプレビュー
                 Dim frmRpt As New mFrmRptPrint
                 gintPrintType = 2
                 With gobjCommDB
@@ -600,7 +600,7 @@ Public Class mFrmH0291MH
                 End With
 
                 CntFP.cntsubFP_Disp(5)
-            Case 7   'エラーリストPDF
+            Case C_ＰＤＦ   'エラーリストPDF
                 Dim frmRpt As New mFrmRptPrint
                 With gobjCommDB
                     If .FncGET_MSG(28, 28) Then
@@ -619,9 +619,9 @@ Public Class mFrmH0291MH
                 gintPrintType = 3
                 frmRpt.ShowDialog()
                 frmRpt = Nothing
-            Case 8
+            Case C_ＣＳＶ
                 subＣＳＶ書出処理()
-            Case 11
+            Case C_読込
                 If Not OpenFile() Then
                     Exit Sub
                 End If
@@ -679,7 +679,7 @@ Public Class mFrmH0291MH
                 Fkey(17) = False
                 subFkey_Function()
                 CntFP.cntsubFP_Focus(12)
-            Case 12
+            Case C_実行
                 ' The form is disabled while writing, so no key can start a second run. F12 stays
                 ' off afterwards until the next read.
                 Me.Enabled = False
@@ -695,10 +695,10 @@ Public Class mFrmH0291MH
 
                 Fkey(12) = False
                 subFkey_Function()
-            Case 13
+            Case C_担当
                 mblnChk_Cancel = True
                 subHome_Key_Down(0)
-            Case 17
+            Case C_設定
                 Dim frm As New FrmH0291MH_設定
                 frm.ShowDialog()
                 frm = Nothing
@@ -1096,10 +1096,10 @@ Public Class mFrmH0291MH
             model.Hinban = file.Hinban(row)
             model.SyohnName = file.SyohnName(row)
             Integer.TryParse(file.Bumon(row), model.Bumon)
-            Dim date3 As Date
+            Dim tagDate As Date
             ' Date.TryParse uses the current culture. An unreadable tag date is stored as 0.
-            If Date.TryParse(file.TagDate(row), date3) Then
-                model.TagDate = CInt(date3.ToString("yyyyMMdd"))
+            If Date.TryParse(file.TagDate(row), tagDate) Then
+                model.TagDate = CInt(tagDate.ToString("yyyyMMdd"))
             Else
                 model.TagDate = 0
             End If
@@ -1113,9 +1113,9 @@ Public Class mFrmH0291MH
             model.Comment = file.Comment(row)
             Decimal.TryParse(file.Teika(row), model.Teika)
             Decimal.TryParse(file.Total(row), model.Total)
-            Dim date2 As Date
-            If Date.TryParse(file.NDate(row), date2) Then
-                model.NDate = CInt(date2.ToString("yyyyMMdd"))
+            Dim nDate As Date
+            If Date.TryParse(file.NDate(row), nDate) Then
+                model.NDate = CInt(nDate.ToString("yyyyMMdd"))
             Else
                 model.NDate = 0
             End If
