@@ -341,7 +341,7 @@ Partial Public Class mFrmH0291MT
         gobjCommDB.pfcGetHacyuSEQ_999()
         ' One number from this sequence is used as the slip number for every line of this import;
         ' lines are told apart by store and line number.
-        Dim tagDate As Integer = gobjCommDB.mintHacyuSEQ_999
+        Dim denp As Integer = gobjCommDB.mintHacyuSEQ_999
         ' One counter per store code, shared by both loops below, so a store's line numbers keep
         ' rising across them. A store that gets two lines from the first loop and one from the
         ' second numbers them 1, 2, 3.
@@ -363,7 +363,7 @@ Partial Public Class mFrmH0291MT
                     gyo999.Add(tenpo.Cd, g)
                 End If
 
-                Call nomalData.Add(New KeyValuePair(Of CsvModel, String)(m, CreateCsv(m, tenpo, tenpo.Kosu, tagDate, g.Value)))
+                Call nomalData.Add(New KeyValuePair(Of CsvModel, String)(m, CreateCsv(m, tenpo, tenpo.Kosu, denp, g.Value)))
             End If
         Next
 
@@ -381,7 +381,7 @@ Partial Public Class mFrmH0291MT
                         gyo999.Add(tenpo.Cd, g)
                     End If
 
-                    Call nomalData.Add(New KeyValuePair(Of CsvModel, String)(m, CreateCsv(m, tenpo, tenpo.Kosu, tagDate, g.Value)))
+                    Call nomalData.Add(New KeyValuePair(Of CsvModel, String)(m, CreateCsv(m, tenpo, tenpo.Kosu, denp, g.Value)))
                 Next
             End If
         Next
@@ -441,12 +441,9 @@ Partial Public Class mFrmH0291MT
         Dim intI As Integer
         Dim astrData() As String
 
-        Dim strWk As String
-        strWk = strData
-
         FncCSV_Data_処理 = True
 
-        astrData = Split(strWk, ",")
+        astrData = Split(strData, ",")
 
         ' Every line must have exactly as many fields as the highest column number used by an
         ' active layout entry (13 by default). Otherwise the line is marked 9 and no field is
