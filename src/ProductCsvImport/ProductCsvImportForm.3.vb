@@ -11,7 +11,7 @@ Partial Public Class ProductCsvImportForm
     '****************************************************************************
     '*機能       :商品データの初期化
     '****************************************************************************
-    Private Sub SubGobjSyohn_New(ByVal intLine As Integer)
+    Private Sub SubGudtSyohn_New(ByVal intLine As Integer)
 
 
         ' Resets every field of the entry at intLine to its blank state, and intLine must be a
@@ -174,20 +174,20 @@ Partial Public Class ProductCsvImportForm
 
         ' Takes the sales and purchase tax categories from the department table, using the entry's
         ' department code.
-        Dim intTAX As Integer
+        Dim intBUMON As Integer
         Dim keys(0) As Object
 
-        intTAX = gudtSYOHN(intLine).mintBUMON               '部門コード
+        intBUMON = gudtSYOHN(intLine).mintBUMON               '部門コード
         ' The point multiplier is set to 1 before either early exit. So it is 1 even when the
         ' department is 0 or not found, whereas the reset leaves it at 0.
         gudtSYOHN(intLine).mintPBAISU = 1          'ポイント倍数
         ' Department 0 means no lookup is done. URITAX and SIRTAX keep whatever they already hold,
         ' which is 0 straight after a reset.
-        If intTAX = 0 Then Exit Sub
+        If intBUMON = 0 Then Exit Sub
 
         ' Rows.Find needs gdtbBumon to have a primary key, or it throws. With a single key value
         ' here, that key must be one column, the department code.
-        keys(0) = intTAX
+        keys(0) = intBUMON
         Dim FindRow As System.Data.DataRow = gdtbBumon.Rows.Find(keys)
         ' If the department is unknown, the tax categories are left unchanged. The point
         ' multiplier is still 1.
@@ -402,9 +402,9 @@ Partial Public Class ProductCsvImportForm
 
         ' The False argument overwrites any existing file rather than appending to it. This write
         ' is not inside a Try, so an I/O error goes up through subXml_画面定義_Read to its caller.
-        Dim Instream As New IO.StreamWriter(mstrXml画面定義_File, False, Shift_JIS)
-        serializer.Serialize(Instream, mXml画面定義)
-        Instream.Close()
+        Dim objWriter As New IO.StreamWriter(mstrXml画面定義_File, False, Shift_JIS)
+        serializer.Serialize(objWriter, mXml画面定義)
+        objWriter.Close()
 
     End Sub
 

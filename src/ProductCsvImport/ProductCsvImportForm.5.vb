@@ -224,15 +224,15 @@ Partial Public Class ProductCsvImportForm
         '取消フラグＯＮ（未使用にする）
         gdtbSyohn.Clear()
         gdtbSyohnH.Clear()
-        Dim tmpB As Boolean
+        Dim blnRet As Boolean
         If gint店舗固定 = 0 Then
             With gobjSyohn配列
                 .gintKAISYA = gintIni会社
                 .gintTENPO = gintIni店舗
                 .gintTNMTNO = gintIni端末
-                tmpB = .FncTanakan_Delete()
+                blnRet = .FncTanakan_Delete()
             End With
-            If tmpB Then
+            If blnRet Then
                 'いったん全てのレコードを未使用にするため、店舗に関するものもコード指定を解除
 
                 For intT = 1 To gintTenpo_max
@@ -304,8 +304,8 @@ Partial Public Class ProductCsvImportForm
                 .gintKAISYA = gintIni会社
                 .gintTENPO = gintIni店舗
                 .gintTNMTNO = gintIni端末
-                tmpB = .FncTanakan_Delete()
-                If tmpB Then
+                blnRet = .FncTanakan_Delete()
+                If blnRet Then
                     ReDim .mintKAISYA(gintYukouMax - 1)
                     ReDim .mintTENPO(gintYukouMax - 1)
                     ReDim .mintTNMTNO(gintYukouMax - 1)
@@ -334,8 +334,8 @@ Partial Public Class ProductCsvImportForm
                         End If
                     Next
                     .gintMax = intj + 1
-                    tmpB = .FncTanakan_Insert配列()
-                    If tmpB Then
+                    blnRet = .FncTanakan_Insert配列()
+                    If blnRet Then
                         If .FncSyohn_Select_F1280MTA(gdtbSyohn) Then
                             ' As in the all-store branch, any ordering item, 106 to 110, triggers the
                             ' second select.
@@ -539,7 +539,6 @@ Partial Public Class ProductCsvImportForm
         Dim intI As Integer
         Dim intj As Integer
         Dim intMaker As Integer
-        Dim strHINBAN As String
         Dim Max_Gyou As Integer = gstrCSV_File_Co '  Ver1.1.0②  del 個数 + 1（ヘッダー行）+ 1（データ終わりDummy行)
 
         ' Part numbers are written only when this processing is switched on and items 9 and 12 are
@@ -561,8 +560,7 @@ Partial Public Class ProductCsvImportForm
                         Else
                             intMaker = .mintSIIRE
                         End If
-                        strHINBAN = .mstrHINBAN
-                        If FncHinban_Check1(intMaker, strHINBAN) = False Then
+                        If FncHinban_Check1(intMaker, .mstrHINBAN) = False Then
                             intj = intj + 1
 
                             Call subSyohn配列_Data_Hinban_set(intI, intj)

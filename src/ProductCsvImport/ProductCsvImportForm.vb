@@ -86,7 +86,7 @@ Partial Public Class ProductCsvImportForm
     ''' Start point for the next automatic JAN search under a prefix; a value outside the prefix's
     ''' range (0 when an import starts) means start from the range start.
     ''' </summary>
-    Private tmpJanFrom As Long
+    Private mlngNextJanFrom As Long
 
     ''' <summary>
     ''' 確認モードのフォームを表示する
@@ -374,7 +374,7 @@ Partial Public Class ProductCsvImportForm
         ' which is why the report loop starts at 1.
         ReDim gudtSYOHN(data.Count)
 
-        tmpJanFrom = 0
+        mlngNextJanFrom = 0
 
         For Each csv As CsvModel In data
 
@@ -421,7 +421,6 @@ Partial Public Class ProductCsvImportForm
         Dim Str_Array() As String   ' カロンをスペースに置換
         Dim j As Integer            ' カウンタ
         Dim i As Integer            ' カウント
-        Dim lngJan_Cd As Long       ' JANコード
 
         FncCSV_Data_処理 = True
 
@@ -429,7 +428,7 @@ Partial Public Class ProductCsvImportForm
         Str_Array = Split(strData, vbTab)
 
         ' CSV構造体にNullを代入
-        Call SubGobjSyohn_New(intLine)
+        Call SubGudtSyohn_New(intLine)
 
         ' 項目数のチェック
         If UBound(Str_Array) + 1 < gintMax_colam Then
@@ -509,8 +508,8 @@ Partial Public Class ProductCsvImportForm
                             ' Each new code under a prefix starts its search from the code given
                             ' to the previous new row, when that code lies in this prefix's range;
                             ' otherwise from the range start.
-                            gudtSYOHN(intLine).mlngCD = .FncAuto_JAN_Get(If(tmpJanFrom < janFrom OrElse tmpJanFrom > janTo, janFrom, tmpJanFrom), janTo)
-                            tmpJanFrom = gudtSYOHN(intLine).mlngCD
+                            gudtSYOHN(intLine).mlngCD = .FncAuto_JAN_Get(If(mlngNextJanFrom < janFrom OrElse mlngNextJanFrom > janTo, janFrom, mlngNextJanFrom), janTo)
+                            mlngNextJanFrom = gudtSYOHN(intLine).mlngCD
                         End If
                     End With
                 Else
@@ -523,8 +522,7 @@ Partial Public Class ProductCsvImportForm
                         If .Fnc品番カラーサイズ_検索(gudtSYOHN(intLine).mintMAKER, gudtSYOHN(intLine).mintBUMON, gudtSYOHN(intLine).mstrHINBAN, gudtSYOHN(intLine).mstrCOLOR, gudtSYOHN(intLine).mstrSSIZE, gudtSYOHN(intLine).mdecDKIN, gudtSYOHN(intLine).mdecUKINS, 0, 99999999999999) = True Then
                             gudtSYOHN(intLine).mlngCD = .mudtSYOHN(0).mlngCD
                         Else
-                            lngJan_Cd = .FncAuto_JAN_Get(gintJAN_Head)
-                            gudtSYOHN(intLine).mlngCD = lngJan_Cd
+                            gudtSYOHN(intLine).mlngCD = .FncAuto_JAN_Get(gintJAN_Head)
                         End If
                     End With
                 End If
