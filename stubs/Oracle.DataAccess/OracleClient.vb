@@ -10,7 +10,7 @@ Namespace Oracle.DataAccess.Client
 
         Friend ReadOnly Inner As MySqlConnection
         ' As in Oracle, a command on this connection takes part in its open transaction.
-        Friend Active As OracleTransaction
+        Friend ActiveTransaction As OracleTransaction
 
         Public Sub New()
             Inner = New MySqlConnection()
@@ -75,8 +75,8 @@ Namespace Oracle.DataAccess.Client
         End Function
 
         Protected Overrides Function BeginDbTransaction(isolationLevel As IsolationLevel) As DbTransaction
-            Active = New OracleTransaction(Me, Inner.BeginTransaction(isolationLevel))
-            Return Active
+            ActiveTransaction = New OracleTransaction(Me, Inner.BeginTransaction(isolationLevel))
+            Return ActiveTransaction
         End Function
 
         Protected Overrides Function CreateDbCommand() As DbCommand
@@ -114,12 +114,12 @@ Namespace Oracle.DataAccess.Client
 
         Public Overrides Sub Commit()
             Inner.Commit()
-            _connection.Active = Nothing
+            _connection.ActiveTransaction = Nothing
         End Sub
 
         Public Overrides Sub Rollback()
             Inner.Rollback()
-            _connection.Active = Nothing
+            _connection.ActiveTransaction = Nothing
         End Sub
     End Class
 
@@ -243,7 +243,7 @@ Namespace Oracle.DataAccess.Client
         ' Oracle bind markers (:name) rewritten as MySqlConnector's (@name).
         Private Function Ready() As MySqlCommand
             _inner.Connection = _connection.Inner
-            _inner.Transaction = If(If(_transaction, _connection.Active)?.Inner, Nothing)
+            _inner.Transaction = If(_transaction, _connection.ActiveTransaction)?.Inner
             _inner.CommandText = ToAtMarkers(CommandText)
             For Each p As MySqlParameter In _inner.Parameters
                 If p.ParameterName.StartsWith(":") Then p.ParameterName = "@" & p.ParameterName.Substring(1)
